@@ -1407,7 +1407,7 @@ Public Class mFrmMT1284
 		'帳票タイトル設定
 		gHeaderTitle = RTrim(gudt項目Data(0).mstrMemo1)
 		
-		For intI = 1 To gintMax項目 / 2
+		For intI = 1 To gintMax項目
 			Select Case intI
 				
 				Case 1 'メーカーコード

@@ -22,11 +22,12 @@ Namespace cls共通
             Controls.AddRange(New Control() {New Label With {.Text = "パスワード:", .Bounds = New Rectangle(12, 14, 96, 20)}, mtxtPassWord, btnOK})
         End Sub
 
-        Protected Overrides Sub OnShown(ByVal e As EventArgs)
-            MyBase.OnShown(e)
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Not Visible Then Return
             mintPassWord = 0
             mtxtPassWord.Text = ""
-            mtxtPassWord.Focus()
+            ActiveControl = mtxtPassWord
         End Sub
     End Class
 

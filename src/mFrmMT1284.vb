@@ -1562,8 +1562,8 @@ Public Class mFrmMT1284
 		key(0) = intCd
 		
 		' Rows.Find needs the CD primary key set in subGetMakerNM; an unknown code returns
-		' Nothing.
-		objRow = gdtbMaker.Rows.Find(key)
+		' Nothing, and so does any code while the brand item is hidden and gdtbMaker unbuilt.
+		If gdtbMaker IsNot Nothing Then objRow = gdtbMaker.Rows.Find(key)
 		
 		If objRow Is Nothing Then
 			

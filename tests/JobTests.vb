@@ -161,6 +161,8 @@ Public Class OutputTests
         Dim strPdf As String = File.ReadAllText(strFile, Text.Encoding.ASCII)
         Assert.StartsWith("%PDF", strPdf)
         Assert.Equal(3, Text.RegularExpressions.Regex.Matches(strPdf, "/Type\s*/Page\b").Count)
+        FKey(frm, 7, Ok)
+        Run(Sub() Assert.Equal("処理を中止しました。", frm.CntFP.mcntFPstrMsg))
         Close(frm)
     End Sub
 

@@ -82,6 +82,14 @@ Public Module Ui
                End Sub
     End Function
 
+    ''' <summary>Notes the codes the master search lists into lst, then hands the window to answer.</summary>
+    Public Function Listed(ByVal lst As List(Of String), ByVal answer As Action(Of Form)) As Action(Of Form)
+        Return Sub(f)
+                   lst.AddRange(Find(Of ListView)(f)(0).Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                   answer(f)
+               End Sub
+    End Function
+
     Public ReadOnly Ok As Action(Of Form) = Sub(f) f.Close()
 
     Public Function Type(ByVal strText As String) As Action(Of Form)

@@ -13,16 +13,14 @@ Namespace clsSNAME
             Public mintKAISYA As Integer
             Public mintMAIN As Integer
             Public mlngSUB As Long
-            Public mstrNM As String
             Public mdecVALUE1 As Decimal
         End Structure
 
         ''' <summary>Reads the SNAME row keyed by mudtSNAME(0) into it; False when there is none.</summary>
         Public Function fncその他名_get() As Boolean
             With mudtSNAME(0)
-                Dim dt As DataTable = mclsCommDB.fncSelect(mcnnMate, "SELECT NM, VALUE1 FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2", .mintKAISYA, .mintMAIN, .mlngSUB)
+                Dim dt As DataTable = mclsCommDB.fncSelect(mcnnMate, "SELECT VALUE1 FROM SNAME WHERE KAISYA = :P0 AND MAIN = :P1 AND SUB = :P2", .mintKAISYA, .mintMAIN, .mlngSUB)
                 If dt.Rows.Count = 0 Then Return False
-                .mstrNM = dt.Rows(0)("NM").ToString
                 .mdecVALUE1 = CDec(If(IsDBNull(dt.Rows(0)("VALUE1")), 0, dt.Rows(0)("VALUE1")))
             End With
             Return True

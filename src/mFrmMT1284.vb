@@ -606,6 +606,9 @@ Public Class mFrmMT1284
 		'   備考　　：
 		'-----------------------------------------------------------------------------------------------------------------------
 		
+		' Under Mono, Shown is still raised after Load closed the form (broken screen definition).
+		If Me.IsDisposed Then Exit Sub
+		
 		Call CntHP.mcntHP_Init()
 		Call CntFP.mcntFP_Init()
 		

@@ -1,5 +1,6 @@
 ' Stand-in for the maker's control library NnsTextBox: a TextBox with the Nns… properties the
-' designer sets; Enter moves on when NnsNextFocus is set, after the form's KeyDown handlers.
+' designer sets; Enter moves on when NnsNextFocus is set, before the form's KeyDown handlers, which
+' may then set focus themselves; NnsErrValue is kept current as the text changes.
 Namespace NnsTextBox
 
     Public Class NnsTextBox
@@ -31,11 +32,17 @@ Namespace NnsTextBox
         Public Property Nnsﾏｲﾅｽ As Boolean
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
-            MyBase.OnKeyDown(e)
-            If e.KeyCode = Keys.Return AndAlso NnsNextFocus AndAlso Not e.Handled Then
+            If e.KeyCode = Keys.Return AndAlso NnsNextFocus Then
                 e.SuppressKeyPress = True
                 FindForm()?.SelectNextControl(Me, True, True, True, True)
             End If
+            MyBase.OnKeyDown(e)
+        End Sub
+
+        ''' <summary>The text is in error when it is neither blank nor a number.</summary>
+        Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+            NnsErrValue = Text <> "" AndAlso Not IsNumeric(Text)
+            MyBase.OnTextChanged(e)
         End Sub
     End Class
 

@@ -27,7 +27,9 @@ Public Class JobTests
         Assert.Equal({"ＦＲＥＥ", "ＦＲＥＥ", " ", " "}, Cells(frm, "SSIZE_NM"))
         Assert.Equal({"1000", "500", "500", "1234"}, Cells(frm, "UKIN"))
         Assert.Equal({"商品T0", " ", " ", "商品T2"}, Cells(frm, "SYOHN_NM"))
+        Run(Sub() Assert.Same(Member(frm, "txtHINBAN"), frm.ActiveControl))
         Assert.Equal({"品番が登録されていません。", "品番を入力してください。"}, Enter(frm, "NONE", ""))
+        Run(Sub() Assert.Same(Member(frm, "txtHINBAN"), frm.ActiveControl))
         Close(frm)
     End Sub
 End Class
@@ -48,16 +50,15 @@ Public Class JobTests2
     End Sub
 
     <Fact>
-    Public Sub Brand_TypedShowsNameOnLeaving_BlankBecomesInitFrom()
+    Public Sub Brand_TypedShowsNameOnLeaving_BlankBecomesInitFrom_LettersSkipCheck()
         Dim frm As mFrmMT1284 = Start()
         Run(Sub()
                 Dim txt As TextBox = CType(Member(frm, "txtMAKER"), TextBox)
-                For Each s As String In {"92", "99", ""}
+                For Each s As String In {"92", "99", "", "abc"}
                     txt.Text = s
-                    Handler(frm, "txtMAKER_LostFocus", txt, EventArgs.Empty)
-                    Assert.Equal(If(s = "92", "ブランド九二", ""), frm.lblMAKERNM.Text)
+                    Key(frm, "txtMAKER", Keys.Return)
+                    Assert.Equal({If(s = "92", "ブランド九二", ""), If(s = "", "0", s)}, {frm.lblMAKERNM.Text, txt.Text})
                 Next
-                Assert.Equal("0", txt.Text)
             End Sub)
         Close(frm)
     End Sub

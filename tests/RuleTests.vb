@@ -68,7 +68,7 @@ Public Class RuleTests
             File.WriteAllText(DefinitionFile, "<XmlData><Xml名称>", SJIS)
             Dim seen As New List(Of String)
             frm = Start(seen:=seen)
-            Assert.Contains("画面定義ファイルが読めません。処理を終了します。", seen)
+            Assert.Equal({"画面定義ファイルが読めません。処理を終了します。"}, seen)
             Run(Sub() Assert.True(frm.IsDisposed OrElse Not frm.Visible))
         Finally
             File.Delete(DefinitionFile)

@@ -8,15 +8,17 @@ Imports Npgsql
 
 Public Module Ui
     Private mctl As Control
+    Private merr As Exception
     Public ReadOnly SJIS As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
     Public Const Cnn As String = "Host=127.0.0.1;Database=mate;Username=nns_mate;Password=nns_mate"
 
-    ''' <summary>Runs act on the UI thread and passes on what it throws.</summary>
+    ''' <summary>Runs act on the UI thread and passes on what it or an event handler throws.</summary>
     Public Sub Run(ByVal act As Action)
         If mctl Is Nothing Then
             Dim ready As New ManualResetEvent(False)
             Dim thd As New Thread(Sub()
                                       mctl = New Control
+                                      AddHandler Application.ThreadException, Sub(s, e) merr = e.Exception
                                       Dim h As IntPtr = mctl.Handle
                                       ready.Set()
                                       Application.Run()
@@ -32,6 +34,9 @@ Public Module Ui
                         Catch ex As Exception
                             err = ex
                         End Try
+                        ' An exception in an event handler reaches Application.ThreadException instead.
+                        If err Is Nothing Then err = merr
+                        merr = Nothing
                     End Sub)
         If err IsNot Nothing Then Throw New Exception(err.ToString, err)
     End Sub
@@ -121,7 +126,8 @@ Public Module Ui
     Public Sub Key(ByVal frm As mFrmMT1284, ByVal strControl As String, ByVal k As Keys)
         Dim ctl As Control = CType(Member(frm, strControl), Control)
         frm.ActiveControl = ctl
-        Handler(frm, If(k = Keys.Return, strControl & "_KeyDown", "FrmMt1284_KeyDown"), ctl, New KeyEventArgs(k))
+        ' Enter goes through the box's own key handling, as the keyboard does; Home reaches the form first (KeyPreview).
+        If k = Keys.Return Then Handler(ctl, "OnKeyDown", New KeyEventArgs(k)) Else Handler(frm, "FrmMt1284_KeyDown", ctl, New KeyEventArgs(k))
     End Sub
 
     Public Sub Sql(ByVal strSql As String)
@@ -163,6 +169,7 @@ Public Module Ui
                 gobjTanto = New clsTANTO.mclsTANTO
                 gobjMaker = New clsMAKER.mclsMAKER
                 gdtbMaker = Nothing
+                gblnChk_Cancel = False
                 gdtbMain = New DataTable
                 mcnnMate = New System.Data.OracleClient.OracleConnection
                 frm = New mFrmMT1284

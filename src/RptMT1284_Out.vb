@@ -173,6 +173,11 @@ Public Class RptMT1284_Out
                     ' so 12345678901 encodes as 012345678901. The printed text still shows the
                     ' original 11 digits.
                     Me.txtSYOHN_CD.OutputFormat = "#####-#####-#"
+                Case Else
+                    ' Any other length gets no barcode and plain digits, so nothing of the previous
+                    ' row's barcode is printed.
+                    Me.Barcode.Style = DataDynamics.ActiveReports.BarCodeStyle.None
+                    Me.txtSYOHN_CD.OutputFormat = Nothing
             End Select
             ' The text field gets the unpadded code, so the visible digits match the stored code
             ' even when the barcode was padded.

@@ -1396,6 +1396,7 @@ Public Class mFrmMT1284
 			
 		End With
 		
+		frmMasterGet.Dispose()
 		frmMasterGet = Nothing
 		
 	End Sub

@@ -82,9 +82,14 @@ Public Class JobTests2
     Public Sub Style_SearchAsksBrandFirstThenListsItsStylesAndAppendsPick()
         Dim frm As mFrmMT1284 = Start()
         Dim lst As New List(Of String)
+        Dim dlg As Form = Nothing
         Run(Sub()
-                Dim seen As List(Of String) = Dialogs(Sub() Key(frm, "txtHINBAN", Keys.Home), Pick("92"), Listed(lst, Pick("T2")))
+                Dim seen As List(Of String) = Dialogs(Sub() Key(frm, "txtHINBAN", Keys.Home), Sub(f)
+                                                                                               dlg = f
+                                                                                               Pick("92")(f)
+                                                                                           End Sub, Listed(lst, Pick("T2")))
                 Assert.Equal({"マスタ検索", "マスタ検索"}, seen)
+                Assert.True(dlg.IsDisposed)
             End Sub)
         Assert.Equal({"T2", "X2", "X3", "X4"}, lst)
         Assert.Equal({"T2"}, Cells(frm, "HINBAN"))

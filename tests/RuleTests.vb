@@ -93,6 +93,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub Report_BarcodeStyleFollowsCodeLength_NoneForType2()
+        Sql("INSERT INTO SYOHN VALUES (9, 9, 1234567890, 'T1', 91, 'しろ', 3, 'Ｌ', 3, 500, 550)")
         Dim frm As mFrmMT1284 = Start()
         Enter(frm, "T0", "T1", "T2")
         Dim lst As New List(Of String)
@@ -104,10 +105,11 @@ Public Class RuleTests
                 Do
                     Handler(rpt, "RptMT1284_Out_FetchData", rpt, e)
                     If e.EOF Then Exit Do
-                    lst.Add(CType(Member(rpt, "Barcode"), AR.Barcode).Style.ToString & " " & rpt.Fields("BARCODE").Value.ToString & " " & CType(Member(rpt, "txtSYOHN_CD"), AR.TextBox).Visible)
+                    lst.Add(CType(Member(rpt, "Barcode"), AR.Barcode).Style.ToString & " " & rpt.Fields("BARCODE").Value.ToString & " " & CType(Member(rpt, "txtSYOHN_CD"), AR.TextBox).Visible & " " & CType(Member(rpt, "txtSYOHN_CD"), AR.TextBox).OutputFormat)
                 Loop
             End Sub)
-        Assert.Equal({"EAN_13 4901234567894 True", "UPC_A 012345678905 True", "UPC_A 123456789012 True", "None 123456789012 False"}, lst)
+        Assert.Equal({"EAN_13 4901234567894 True ##-#####-#####-#", "UPC_A 012345678905 True #####-#####-#", "UPC_A 123456789012 True ##-#####-#####-#",
+                      "None 123456789012 True ", "None 123456789012 False "}, lst)
         Close(frm)
     End Sub
 End Class

@@ -1,5 +1,5 @@
 Imports System.Data.OracleClient
-Imports GrapeCity.Win.MultiRow
+Imports GrapeCity.Win.ElTabelle
 Imports clsCommDB
 Imports clsTANTO
 Imports clsMAKER

@@ -1,9 +1,6 @@
 Imports System.Drawing.Printing
 Imports System.Data.OracleClient
-Imports ActiveReports
-Imports ActiveReports.Controls
-Imports ActiveReports.Document
-Imports ActiveReports.Events
+Imports DataDynamics.ActiveReports
 Imports System.IO
 Imports System.Xml.Serialization
 Imports VB = Microsoft.VisualBasic

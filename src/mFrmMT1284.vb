@@ -141,7 +141,7 @@ Public Class mFrmMT1284
 		
 		Dim blnRet As Boolean
 		Dim strData As String = ""
-		Dim intI As Integer = 1
+		Dim intI As Integer = C_ヘッダー1
 		
 		strData = strData & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1 & ","
 		strData = strData & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 & ","
@@ -306,13 +306,13 @@ Public Class mFrmMT1284
 		sub各項目定義変換処理(strData, 0)
 		
 		strData = Split(mXml画面定義.Xmlメーカー, ",")
-		sub各項目定義変換処理(strData, 1)
+		sub各項目定義変換処理(strData, C_メーカー)
 		
 		strData = Split(mXml画面定義.Xml品番, ",")
-		sub各項目定義変換処理(strData, 2)
+		sub各項目定義変換処理(strData, C_品番)
 		
 		strData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-		sub帳票ヘッダー項目定義変換処理(strData, 1)
+		sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー1)
 		
 		gstrPrinterNm = mXml画面定義.Xmlプリンター
 		
@@ -579,13 +579,13 @@ Public Class mFrmMT1284
 		
 		' mstrCommand must already be set here, because subXml_to_項目Data splits it into
 		' gudtCommandData. The definition must also be loaded before the brand check below, which
-		' reads gudt項目Data(1).mintFlag from it.
+		' reads gudt項目Data(C_メーカー).mintFlag from it.
 		subXml_画面定義_Read()
 		
 		Call SubMainDataTable_Set()
 		
 		' gdtbMaker is built only when the brand item is shown, and fncMaker_Nm_Get needs it.
-		If gudt項目Data(1).mintFlag = 1 Then
+		If gudt項目Data(C_メーカー).mintFlag = 1 Then
 			
 			Call subGetMakerNM()
 			
@@ -742,7 +742,7 @@ Public Class mFrmMT1284
 						Call subタグ処理(CInt(Me.ActiveControl.Tag))
 					Case "txtHINBAN"
 						
-						If gudt項目Data(1).mintFlag = 1 Then
+						If gudt項目Data(C_メーカー).mintFlag = 1 Then
 							' Val gives 0 for blank or non-numeric text. Comparing a string to
 							' Nothing is also True for an empty name, so both cases count as no
 							' brand. The brand search opens first; the style search follows only
@@ -780,11 +780,11 @@ Public Class mFrmMT1284
 		
 		Select Case e
 			
-			Case 1 '終了
+			Case F終了 '終了
 				
 				Me.Close()
 				
-			Case 3 '中止
+			Case F中止 '中止
 				
 				txtMAKER.Text = Nothing
 				lblMAKERNM.Text = Nothing
@@ -793,7 +793,7 @@ Public Class mFrmMT1284
 				mrsMEISAI.Clear()
 				txtMAKER.Focus()
 				
-			Case 5 '表示
+			Case F印刷 '表示
 				
 				'マルチＲｏｗシートに１件以上のデータが存在するかどうか？
 				If mrsMEISAI.MaxMRows > 0 Then
@@ -823,7 +823,7 @@ Public Class mFrmMT1284
 				txtHINBAN.Focus()
 				txtHINBAN.SelectAll()
 				
-			Case 6 '即印字
+			Case F即印刷 '即印字
 				
 				'マルチＲｏｗシートに１件以上のデータが存在するかどうか？
 				If mrsMEISAI.MaxMRows > 0 Then
@@ -850,7 +850,7 @@ Public Class mFrmMT1284
 				txtHINBAN.Focus()
 				txtHINBAN.SelectAll()
 				
-			Case 7 'PDF
+			Case FＰＤＦ 'PDF
 				
 				'マルチＲｏｗシートに１件以上のデータが存在するかどうか？
 				If mrsMEISAI.MaxMRows > 0 Then
@@ -879,7 +879,7 @@ Public Class mFrmMT1284
 				txtHINBAN.Focus()
 				txtHINBAN.SelectAll()
 				
-			Case 8 'CSV
+			Case FＣＳＶ 'CSV
 				
 				'マルチＲｏｗシートに１件以上のデータが存在するかどうか？
 				If mrsMEISAI.MaxMRows > 0 Then
@@ -1329,25 +1329,25 @@ Public Class mFrmMT1284
 					.mlngInCond1_From = 0
 					.mlngInCond1_To = 99999
 					
-				Case 1 'メーカー
+				Case C_メーカー 'メーカー
 					
 					.mstrInCond1_Name = "ブランド:"
 					.mlngInCond1_From = 0
 					.mlngInCond1_To = 99999
 					.intDispSort_09 = 1
 					
-				Case 2 '品番
+				Case C_品番 '品番
 					
 					' With the brand item hidden, the style search spans 0 to 999999999. Otherwise
 					' it is fixed to the entered brand, so txtMAKER must hold a numeric code here.
-					If gudt項目Data(1).mintFlag = 0 Then
+					If gudt項目Data(C_メーカー).mintFlag = 0 Then
 						.mblnInCond1_Flag = True
-						.mstrInCond1_Name = Replace(gudt項目Data(1).mstrName, "*", "")
+						.mstrInCond1_Name = Replace(gudt項目Data(C_メーカー).mstrName, "*", "")
 						.mlngInCond1_From = 0
 						.mlngInCond1_To = 999999999
 					Else
 						.mblnInCond1_Flag = False
-						.mstrInCond1_Name = Replace(gudt項目Data(1).mstrName, "*", "")
+						.mstrInCond1_Name = Replace(gudt項目Data(C_メーカー).mstrName, "*", "")
 						.mlngInCond1_From = CInt(txtMAKER.Text)
 						.mlngInCond1_To = CInt(txtMAKER.Text)
 					End If
@@ -1372,13 +1372,13 @@ Public Class mFrmMT1284
 						Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 						Call subFkey_Function()
 						
-					Case 1
+					Case C_メーカー
 						
 						txtMAKER.Text = Format(.mlngOutCD, "#0")
 						lblMAKERNM.Text = .mstrOutNM.Trim
 						Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 						
-					Case 2
+					Case C_品番
 						
 						txtHINBAN.Text = .mstrOutCD
 						SubChkHinban()
@@ -1411,7 +1411,7 @@ Public Class mFrmMT1284
 		For intI = 1 To gintMax項目
 			Select Case intI
 				
-				Case 1 'メーカーコード
+				Case C_メーカー 'メーカーコード
 					
 					If gudt項目Data(intI).mintFlag = 1 Then
 						lblMAKER.Text = gudt項目Data(intI).mstrName.TrimEnd
@@ -1428,9 +1428,9 @@ Public Class mFrmMT1284
 						' The offsets from PosX are: text box +144, drop-down button +246, name
 						' label +266. With the default PosX of 288 these give 432, 534 and 554,
 						' the designer positions.
-						txtMAKER.Left = gudt項目Data(intI).mintPosX + 144
-						cboMAKER.Left = gudt項目Data(intI).mintPosX + 244 + 2
-						lblMAKERNM.Left = gudt項目Data(intI).mintPosX + 244 + 2 + 20
+						txtMAKER.Left = gudt項目Data(intI).mintPosX + C_Left_A
+						cboMAKER.Left = gudt項目Data(intI).mintPosX + C_Left_B
+						lblMAKERNM.Left = gudt項目Data(intI).mintPosX + C_Left_C
 						
 						lblMAKER.Visible = True
 						txtMAKER.Visible = True
@@ -1438,7 +1438,7 @@ Public Class mFrmMT1284
 						lblMAKERNM.Visible = True
 					End If
 					
-				Case 2 '品番コード
+				Case C_品番 '品番コード
 					
 					If gudt項目Data(intI).mintFlag = 1 Then
 						lblHINBAN.Text = gudt項目Data(intI).mstrName.TrimEnd
@@ -1449,7 +1449,7 @@ Public Class mFrmMT1284
 						lblHINBAN.Top = gudt項目Data(intI).mintPosY
 						txtHINBAN.Top = gudt項目Data(intI).mintPosY
 						lblHINBAN.Left = gudt項目Data(intI).mintPosX
-						txtHINBAN.Left = gudt項目Data(intI).mintPosX + 144
+						txtHINBAN.Left = gudt項目Data(intI).mintPosX + C_Left_A
 						lblHINBAN.Visible = True
 						txtHINBAN.Visible = True
 					End If
@@ -1592,7 +1592,7 @@ Public Class mFrmMT1284
 		If Not (gblnChk_Cancel Or txtMAKER.NnsErrValue) Then
 			
 			If txtMAKER.Text = Nothing Then
-				txtMAKER.Text = CStr(gudt項目Data(1).mlngInitFrom)
+				txtMAKER.Text = CStr(gudt項目Data(C_メーカー).mlngInitFrom)
 				gblnERR_On = True
 			End If
 			
@@ -1614,7 +1614,7 @@ Public Class mFrmMT1284
 	
 	Private Sub lblMAKER_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblMAKER.MouseClick
 		' ToTxtFlag 1 stops a click on the label from opening the brand search.
-		If gudt項目Data(1).mintToTxtFlag = 1 Then
+		If gudt項目Data(C_メーカー).mintToTxtFlag = 1 Then
 			Exit Sub
 		End If
 		Call subタグ処理(CInt(txtMAKER.Tag))
@@ -1623,12 +1623,12 @@ Public Class mFrmMT1284
 	Private Sub cboMAKER_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMAKER.DropDown
 		' While the list is open, the combo is widened to 146 px over the code box at PosX+144. On
 		' close it shrinks back to the 20 px button at PosX+246.
-		cboMAKER.SetBounds(gudt項目Data(1).mintPosX + 144, gudt項目Data(1).mintPosY, 146, 20)
+		cboMAKER.SetBounds(gudt項目Data(C_メーカー).mintPosX + C_Left_A, gudt項目Data(C_メーカー).mintPosY, C_ComboBoxWidth, C_ComboBoxHeight)
 		cboMAKER.MaxDropDownItems = 10
 	End Sub
 	
 	Private Sub cboMAKER_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMAKER.DropDownClosed
-		cboMAKER.SetBounds(gudt項目Data(1).mintPosX + 244 + 2, gudt項目Data(1).mintPosY, 20, 20)
+		cboMAKER.SetBounds(gudt項目Data(C_メーカー).mintPosX + C_Left_B, gudt項目Data(C_メーカー).mintPosY, C_ComboBoxWidth_Org, C_ComboBoxHeight)
 		cboMAKER.Refresh()
 		txtHINBAN.Focus()
 	End Sub

@@ -4,7 +4,6 @@ Public Class RptMT1284_Out
     Inherits DataDynamics.ActiveReports.ActiveReport
 
     Dim mintI As Integer = 0
-    Dim i As Integer = 1
     ''' <summary>
     ''' Captured once when the report is constructed. Rows added to gdtbMain_Total afterwards are
     ''' never fetched, and the progress maximum uses this same count.
@@ -97,9 +96,6 @@ Public Class RptMT1284_Out
         Me.Fields.Add("SEQ")
         Me.Fields.Add("DATE")
         Me.Fields.Add("TITLE")
-        Me.Fields.Add("DATE")
-        Me.Fields.Add("DATE")
-        Me.Fields.Add("DATE")
         Me.Fields.Add("HINBAN")
         Me.Fields.Add("SYOHN_NM")
         Me.Fields.Add("UKIN")
@@ -107,7 +103,6 @@ Public Class RptMT1284_Out
         Me.Fields.Add("COLO_NO")
         Me.Fields.Add("COLOR_NM")
         Me.Fields.Add("SSIZE_NM")
-        Me.Fields.Add("SYOHN_CD")
         Me.Fields.Add("TYPE_NM")
         Me.Fields.Add("BARCODE")
 
@@ -125,8 +120,6 @@ Public Class RptMT1284_Out
     End Sub
 
     Private Sub RptMT1284_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
-        Dim mintDUMMY As Integer = 0
-
         ' mintI is the zero-based index of the next row. An empty table ends the report on the
         ' first fetch.
         If mintI > mintDitailMax - 1 Then

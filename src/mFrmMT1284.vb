@@ -45,7 +45,6 @@ Public Class mFrmMT1284
 		'   機能　　：ＣＳＶ書出処理
 		'   備考　　：
 		'-----------------------------------------------------------------------------------------------------------------------
-		Dim strCSV_Write_File_Name As String
 		Dim intCSV_Write_Status As Integer
 		
 		If gobjCommDB.FncGET_MSG(26, 26) Then
@@ -71,7 +70,6 @@ Public Class mFrmMT1284
 		gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
 		Call gobjCommDB.pfcCSV_Write_Main()
 		
-		strCSV_Write_File_Name = gobjCommDB.mstrCSV_Write_File_Name
 		intCSV_Write_Status = gobjCommDB.mintCSV_Write_Status
 		
 		If intCSV_Write_Status = 0 Then
@@ -1528,7 +1526,6 @@ Public Class mFrmMT1284
 	
 	Public Sub subGetMakerNM()
 		
-		Dim wstrSQL As String = Nothing
 		Dim objKeys(0) As DataColumn
 		
 		' The list is built once and cached in gdtbMaker; later calls reuse it.
@@ -1666,7 +1663,7 @@ Public Class mFrmMT1284
 			lngTANTO = CLng(CntHP.mcntHP_NAME(8))
 			
 			gobjTanto.mintKAISYA = gintIni会社
-			gobjTanto.mlngCD = CInt(lngTANTO)
+			gobjTanto.mlngCD = lngTANTO
 			blnEXIST = gobjTanto.fncTANTO_Check
 			
 			If blnEXIST = True Then
@@ -1740,10 +1737,8 @@ Public Class mFrmMT1284
 		gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
 		Call gobjCommDB.pfcCSV_Write_Main()
 		
-		Dim strCSV_Write_File_Name As String
 		Dim intCSV_Write_Status As Integer
 		
-		strCSV_Write_File_Name = gobjCommDB.mstrCSV_Write_File_Name
 		intCSV_Write_Status = gobjCommDB.mintCSV_Write_Status
 		
 		If intCSV_Write_Status = 0 Then

@@ -175,7 +175,7 @@ Module ModMT1284_Main
     ''' </summary>
     Public gudtCommandData(5) As Command項目
     Public Structure Command項目
-        Public mstrConnand As String
+        Public mstrCommand As String
     End Structure
 
     ''' <summary>

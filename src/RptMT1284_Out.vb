@@ -8,7 +8,7 @@ Public Class RptMT1284_Out
     ''' Captured once when the report is constructed. Rows added to gdtbMain_Total afterwards are
     ''' never fetched, and the progress maximum uses this same count.
     ''' </summary>
-    Dim mintDitailMax As Integer = gdtbMain_Total.Rows.Count
+    Dim mintDetailMax As Integer = gdtbMain_Total.Rows.Count
     Dim mRow_M As DataRow
 
     Public Sub New()
@@ -116,13 +116,13 @@ Public Class RptMT1284_Out
         Me.Fields("DATE").Value = Format(Now, "印字日時 : yyyy年MM月dd日 HH:mm:ss")
 
         'クリスタルレポートのピッチ
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
     End Sub
 
     Private Sub RptMT1284_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
         ' mintI is the zero-based index of the next row. An empty table ends the report on the
         ' first fetch.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If

@@ -362,15 +362,15 @@ Public Class mFrmMT1284
 		For intI = 0 To strData.GetUpperBound(0)
 			Select Case intI
 				Case 0
-					gudtCommandData(1).mstrConnand = strData(0)
+					gudtCommandData(1).mstrCommand = strData(0)
 				Case 1
-					gudtCommandData(2).mstrConnand = strData(1)
+					gudtCommandData(2).mstrCommand = strData(1)
 				Case 2
-					gudtCommandData(3).mstrConnand = strData(2)
+					gudtCommandData(3).mstrCommand = strData(2)
 				Case 3
-					gudtCommandData(4).mstrConnand = strData(3)
+					gudtCommandData(4).mstrCommand = strData(3)
 				Case 4
-					gudtCommandData(5).mstrConnand = strData(4)
+					gudtCommandData(5).mstrCommand = strData(4)
 			End Select
 		Next
 		

@@ -32,12 +32,6 @@ Public Class JobTests
         Run(Sub() Assert.Same(Member(frm, "txtHINBAN"), frm.ActiveControl))
         Close(frm)
     End Sub
-End Class
-
-Public Class JobTests2
-    Public Sub New()
-        Ui.Rows()
-    End Sub
 
     <Fact>
     Public Sub Staff_UnregisteredSearches_WrongPasswordSaysSoAndSearchesAgain()

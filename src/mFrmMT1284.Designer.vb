@@ -176,6 +176,7 @@ Partial Class mFrmMT1284
         '
         'cboMAKER
         '
+        Me.cboMAKER.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboMAKER.Font = New System.Drawing.Font("MS UI Gothic", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.cboMAKER.FormattingEnabled = True
         Me.cboMAKER.Location = New System.Drawing.Point(534, 96)
